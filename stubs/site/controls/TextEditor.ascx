@@ -1,0 +1,1 @@
+<%@ Control Inherits="DotNetNuke.UI.UserControls.TextEditor" %>
