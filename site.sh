@@ -67,7 +67,7 @@ http {
 CONF
     nginx -c "$RUN/nginx.conf"
     for i in $(seq 60); do
-        curl -s -o /dev/null "http://localhost:$PORT/Default.aspx?mid=1" && break; sleep 1
+        curl -sf -o /dev/null "http://localhost:$PORT/Default.aspx?mid=1" && break; sleep 1
     done
     echo "Site:     http://localhost:$PORT/Default.aspx?mid=1"
     echo "Settings: http://localhost:$PORT/Default.aspx?mid=1&ctl=Settings"

@@ -1,4 +1,4 @@
-Partial Class Confirmation
+Partial Public Class Confirmation
 
     Protected WithEvents label1 As Global.System.Web.UI.WebControls.Label
 
