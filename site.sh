@@ -6,7 +6,6 @@ ROOT=$(cd "$(dirname "$0")" && pwd)
 SITE=$ROOT/.site
 RUN=$ROOT/.run
 PORT=${SITE_PORT:-8080}
-export MONO_IOMAP=all
 
 stop() {
     for p in fastcgi smtp; do

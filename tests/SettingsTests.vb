@@ -25,6 +25,21 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub LoadWithoutTheTemplateFileShowsTheErrorInTheModuleAndLoadsNoSetting()
+        Dim moduleId = NewModuleId()
+        SetSettings(moduleId, "field_lblname", "Full name")
+        Dim template = Path.Combine(ModuleDir, "TemplateLayout.html")
+        File.Move(template, template & ".away")
+        Try
+            Dim page = GetPage(PageUrl(moduleId, "Settings"))
+            Assert.Contains("TemplateLayout.html", page.Substring(page.IndexOf("Error:")))
+            Assert.Contains("value=""Name"" name=""ctl02$txtname""", page)
+        Finally
+            File.Move(template & ".away", template)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UpdateStoresEverySettingWritesTheTemplateAndTheViewFollows()
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_namevisible", "True", "field_emailvisible", "True")
