@@ -174,7 +174,7 @@ Public Class SqlDataProvider
     Public Overrides Sub AddContactForm(ByVal ModuleId As Integer, ByVal Name As String, ByVal Email As String, ByVal Phone As String, ByVal Address As String, ByVal Remarks As String, ByVal City As String, ByVal State As String, ByVal ZipCode As String, ByVal Country As String, ByVal CompanyName As String, ByVal CompanyWebsite As String)
 
         ' Twelve values by position; their order must match the procedure's parameters.
-        SqlHelper.ExecuteNonQuery(ConnectionString, "Contact_Insert", ModuleId, Name, Email, Phone, Address, Remarks, City, State, ZipCode, Country, CompanyName, CompanyWebsite)
+        SqlHelper.ExecuteNonQuery(ConnectionString, GetFullyQualifiedName("Contact_Insert"), ModuleId, Name, Email, Phone, Address, Remarks, City, State, ZipCode, Country, CompanyName, CompanyWebsite)
 
 
     End Sub

@@ -171,10 +171,10 @@ Public Class Settings
 
             End If
             ' This runs on every load, so the map is drawn again after each postback. The zoom
-            ' text goes into the script as a bare number, while the two text values are encoded
+            ' text goes into the script as the number it starts with, while the two text values are encoded
             ' for single-quoted strings. For example, zoom "12", info "Head office" and address "1
             ' Main St" give initialize(12);showAddress('Head office','1 Main St');.
-            ScriptManager.RegisterStartupScript(Page, Page.GetType, "page-load", "initialize(" + txtmapzoomlevel.Text + ");showAddress('" + HttpUtility.JavaScriptStringEncode(txtmapuserinfo.Text) + "','" + HttpUtility.JavaScriptStringEncode(txtmapaddress.Text) + "');", True)
+            ScriptManager.RegisterStartupScript(Page, Page.GetType, "page-load", "initialize(" & Val(txtmapzoomlevel.Text) & ");showAddress('" + HttpUtility.JavaScriptStringEncode(txtmapuserinfo.Text) + "','" + HttpUtility.JavaScriptStringEncode(txtmapaddress.Text) + "');", True)
 
         Catch exc As Exception
             ProcessModuleLoadException(Me, exc)
@@ -268,14 +268,14 @@ Public Class Settings
     Protected Sub btnpreview_Click(sender As Object, e As EventArgs) Handles btnpreview.Click
         ' Uses the current, possibly unsaved, text box values, so the preview shows edits before
         ' they are saved.
-        ScriptManager.RegisterStartupScript(Page, Page.GetType, "page-load", "initialize(" + txtmapzoomlevel.Text + ");showAddress('" + HttpUtility.JavaScriptStringEncode(txtmapuserinfo.Text) + "','" + HttpUtility.JavaScriptStringEncode(txtmapaddress.Text) + "');", True)
+        ScriptManager.RegisterStartupScript(Page, Page.GetType, "page-load", "initialize(" & Val(txtmapzoomlevel.Text) & ");showAddress('" + HttpUtility.JavaScriptStringEncode(txtmapuserinfo.Text) + "','" + HttpUtility.JavaScriptStringEncode(txtmapaddress.Text) + "');", True)
     End Sub
 #End Region
 
 #Region "fileuploader"
     Protected Sub btnupload_Click(sender As Object, e As EventArgs) Handles btnupload.Click
-        ' The three uploads are handled one after another. A failure skips the ones that follow,
-        ' and the files saved before it stay saved.
+        ' The three uploads are handled one after another. A failure shows the error in the module
+        ' and skips the ones that follow, and the files saved before it stay saved.
         Try
             ' Only a present file with an allowed extension is saved. Only the file name is stored
             ' in the setting, and a file with the same name replaces the earlier image.
@@ -297,7 +297,7 @@ Public Class Settings
             End If
 
         Catch ex As Exception
-
+            ProcessModuleLoadException(Me, ex)
         End Try
 
 

@@ -57,7 +57,7 @@ Public Class ViewContactForm
 
             If (Not (Me.Page.ClientScript.IsClientScriptBlockRegistered("page-load"))) Then
 
-                ScriptManager.RegisterStartupScript(Me.Page, Me.Page.GetType, "page-load1", "initialize(" & zoomlevel & ");" & "showAddress('" & userinfo & "','" & address & "');", True)
+                ScriptManager.RegisterStartupScript(Me.Page, Me.Page.GetType, "page-load1", "initialize(" & Val(zoomlevel) & ");" & "showAddress('" & HttpUtility.JavaScriptStringEncode(userinfo) & "','" & HttpUtility.JavaScriptStringEncode(address) & "');", True)
 
 
             End If
@@ -391,6 +391,7 @@ Public Class ViewContactForm
                     ltlLayout.Text = strdjtemplate
                     ltlLayout.Text = ltlLayout.Text & "<br/><div class='gcopyright'><a href='http://www.vendor.example' >Powered By Vendor</a></div>"
                 End If
+                objstreamreader.Close()
             End If
 
 
@@ -499,6 +500,8 @@ Public Class ViewContactForm
 
 
             smtpobject.Send(message_layout)
+            smtpobject.Dispose()
+            message_layout.Dispose()
 
             Return True
         Catch ex As Exception

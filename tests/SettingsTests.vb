@@ -8,7 +8,7 @@ Public Class SettingsTests
     Public Sub LoadFillsTheControlsTheLayoutEditorAndTheMapScript()
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_lblname", "Full name", "field_namevisible", "True", "field_emailvisible", "False",
-                    "field_smtpserver", "mail.example.org", "field_mapzoomlevel", "5", "field_mapuserinfo", "Shop", "field_mapaddress", "2 High St")
+                    "field_smtpserver", "mail.example.org", "field_mapzoomlevel", "5 (city)", "field_mapuserinfo", "Shop", "field_mapaddress", "2 High St")
         Dim template = Path.Combine(ModuleDir, "TemplateLayout.html")
         File.WriteAllText(template, "<p>[txt_name]</p>")
         Try

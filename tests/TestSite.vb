@@ -68,6 +68,12 @@ Public Module TestSite
         Return _client.PostAsync(url, content).Result
     End Function
 
+    ''' <summary>How many open file handles of the processes on this machine point at the file.</summary>
+    Public Function OpenHandles(ByVal file As String) As Integer
+        Dim ls = Process.Start(New ProcessStartInfo("sh", "-c 'ls -l /proc/[0-9]*/fd 2>/dev/null'") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+        Return Regex.Matches(ls.StandardOutput.ReadToEnd(), Regex.Escape(file)).Count
+    End Function
+
     Private Function Attribute(ByVal tag As String, ByVal name As String) As String
         Dim m = Regex.Match(tag, "\b" & name & "=""([^""]*)""")
         Return If(m.Success, Net.WebUtility.HtmlDecode(m.Groups(1).Value), Nothing)

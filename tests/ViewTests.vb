@@ -8,8 +8,8 @@ Public Class ViewTests
     Public Sub BuiltInLayoutShowsTheVisibleFieldsCountriesCaptchaButtonsAndMap()
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_namevisible", "True", "field_emailvisible", "True", "field_countryvisible", "True",
-                    "field_captchavisible", "True", "field_phonevisible", "False", "field_mapzoomlevel", "7",
-                    "field_mapuserinfo", "Head office", "field_mapaddress", "1 Main St")
+                    "field_captchavisible", "True", "field_phonevisible", "False", "field_mapzoomlevel", "7 (city)",
+                    "field_mapuserinfo", "Head office", "field_mapaddress", "1 King's Rd")
         Dim page = GetPage(PageUrl(moduleId))
 
         Assert.Contains("id='txtname'", page)
@@ -22,7 +22,7 @@ Public Class ViewTests
         Assert.Contains("Images/cancel.jpg", page)
         Assert.Contains("Images/refresh8.jpg", page)
         Assert.Contains("id='map_canvas'", page)
-        Assert.Contains("initialize(7);showAddress('Head office','1 Main St');", page)
+        Assert.Contains("initialize(7);showAddress('Head office','1 King\u0027s Rd');", page)
         Assert.Contains("DrawCaptcha();", page)
     End Sub
 
@@ -41,6 +41,7 @@ Public Class ViewTests
             Assert.Contains("id='submit' name='btnsubmit'", page)
             Assert.Contains("id='cancel' name='btncancel'", page)
             Assert.Contains("id='map_canvas'", page)
+            Assert.Equal(0, OpenHandles(template))
         Finally
             File.WriteAllText(template, "")
         End Try

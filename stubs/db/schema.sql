@@ -35,7 +35,7 @@ BEGIN
     DELETE FROM SYBEVAN_ContactForm WHERE ModuleId = pModuleId AND ItemId = pItemId;
 END //
 
-CREATE OR REPLACE PROCEDURE Contact_Insert(IN pModuleId INT, IN pName VARCHAR(100), IN pEmail VARCHAR(100),
+CREATE OR REPLACE PROCEDURE SYBEVAN_Contact_Insert(IN pModuleId INT, IN pName VARCHAR(100), IN pEmail VARCHAR(100),
     IN pPhone VARCHAR(50), IN pAddress VARCHAR(500), IN pRemarks TEXT, IN pCity VARCHAR(100), IN pState VARCHAR(100),
     IN pZipcode VARCHAR(20), IN pCountry VARCHAR(100), IN pCompanyName VARCHAR(200), IN pCompanyWebsite VARCHAR(200))
 BEGIN
