@@ -177,208 +177,160 @@ Public Class ViewContactForm
 
                         If (ht("field_namevisible") = False) Then
 
-                            strdjtemplate.Replace("[title_name]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_name]", "")
-                            strdjtemplate.Replace("[txt_name]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_name]", "")
                         Else
 
-                            strdjtemplate.Replace("[title_name]", ht("field_lblname"))
                             strdjtemplate = strdjtemplate.Replace("[title_name]", ht("field_lblname"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_name]")) Then
-                        strdjtemplate.Replace("[txt_name]", "<input type='text' name='txtname' id='txtname' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_name]", "<input type='text' name='txtname' id='txtname' />")
                     End If
                     '----------------------------------------Company Name-----------------------------------------------------
                     If (strdjtemplate.Contains("[title_companyname]")) Then
                         If (ht("field_companynamevisible") = False) Then
-                            strdjtemplate.Replace("[title_companyname]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_companyname]", "")
-                            strdjtemplate.Replace("[txt_companyname]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_companyname]", "")
                         Else
-                            strdjtemplate.Replace("[title_companyname]", ht("field_companyname"))
                             strdjtemplate = strdjtemplate.Replace("[title_companyname]", ht("field_companyname"))
                         End If
 
                     End If
                     If (strdjtemplate.Contains("[txt_companyname]")) Then
-                        strdjtemplate.Replace("[txt_companyname]", "<input type='text' name='txtcompanyname' id='txtcompanyname' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_companyname]", "<input type='text' name='txtcompanyname' id='txtcompanyname' />")
                     End If
                     ' ------------------------------------------------Website------------------------------------
                     If (strdjtemplate.Contains("[title_website]")) Then
                         If (ht("field_websitevisible") = False) Then
-                            strdjtemplate.Replace("[title_website]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_website]", "")
-                            strdjtemplate.Replace("[txt_website]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_website]", "")
                         Else
-                            strdjtemplate.Replace("[title_website]", ht("field_website"))
                             strdjtemplate = strdjtemplate.Replace("[title_website]", ht("field_website"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_website]")) Then
-                        strdjtemplate.Replace("[txt_website]", "<input type='text' name='txtwebsite' id='txtwebsite' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_website]", "<input type='text' name='txtwebsite' id='txtwebsite' />")
                     End If
                     '-------------------------------------------------------Email-------------------------------------------
                     If (strdjtemplate.Contains("[title_email]")) Then
                         If (ht("field_emailvisible") = False) Then
-                            strdjtemplate.Replace("[title_email]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_email]", "")
-                            strdjtemplate.Replace("[txt_email]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_email]", "")
                         Else
-                            strdjtemplate.Replace("[title_email]", ht("field_lblemail"))
                             strdjtemplate = strdjtemplate.Replace("[title_email]", ht("field_lblemail"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_email]")) Then
-                        strdjtemplate.Replace("[txt_email]", "<input type='text' name='txtemail' id='txtemail' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_email]", "<input type='text' name='txtemail' id='txtemail' />")
                     End If
                     '-----------------------------------------------------Phone-----------------------------------------------
                     If (strdjtemplate.Contains("[title_phone]")) Then
                         If (ht("field_phonevisible") = False) Then
-                            strdjtemplate.Replace("[title_phone]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_phone]", "")
-                            strdjtemplate.Replace("[txt_phone]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_phone]", "")
                         Else
-                            strdjtemplate.Replace("[title_phone]", ht("field_lblphone"))
                             strdjtemplate = strdjtemplate.Replace("[title_phone]", ht("field_lblphone"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_phone]")) Then
-                        strdjtemplate.Replace("[txt_phone]", "<input type='text' name='txtphone' id='txtphone' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_phone]", "<input type='text'name='txtphone' id='txtphone' />")
                     End If
                     '-----------------------------------------------------Country-----------------------------------------------
                     If (strdjtemplate.Contains("[title_country]")) Then
                         If (ht("field_countryvisible") = False) Then
-                            strdjtemplate.Replace("[title_country]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_country]", "")
-                            strdjtemplate.Replace("[txt_country]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_country]", "")
                         Else
-                            strdjtemplate.Replace("[title_country]", ht("field_lblcountry"))
                             strdjtemplate = strdjtemplate.Replace("[title_country]", ht("field_lblcountry"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_country]")) Then
-                        strdjtemplate.Replace("[txt_country]", lstcountry)
                         strdjtemplate = strdjtemplate.Replace("[txt_country]", lstcountry)
                     End If
                     '-------------------------------------------------------------State------------------------------------
                     If (strdjtemplate.Contains("[title_state]")) Then
                         If (ht("field_statevisible") = False) Then
-                            strdjtemplate.Replace("[title_state]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_state]", "")
-                            strdjtemplate.Replace("[txt_state]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_state]", "")
                         Else
-                            strdjtemplate.Replace("[title_state]", ht("field_lblstate"))
                             strdjtemplate = strdjtemplate.Replace("[title_state]", ht("field_lblstate"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_state]")) Then
-                        strdjtemplate.Replace("[txt_state]", "<input type='text' name='txtstate' id='txtstate' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_state]", "<input type='text'name='txtstate' id='txtstate' />")
                     End If
 
                     '-----------------------------------------------------------City------------------------------------------
                     If (strdjtemplate.Contains("[title_city]")) Then
                         If (ht("field_cityvisible") = False) Then
-                            strdjtemplate.Replace("[title_city]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_city]", "")
-                            strdjtemplate.Replace("[txt_city]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_city]", "")
                         Else
-                            strdjtemplate.Replace("[title_city]", ht("field_lblcity"))
                             strdjtemplate = strdjtemplate.Replace("[title_city]", ht("field_lblcity"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_city]")) Then
-                        strdjtemplate.Replace("[txt_city]", "<input type='text' name='txtcity' id='txtcity' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_city]", "<input type='text'name='txtcity' id='txtcity' />")
                     End If
 
                     '-----------------------------------------------------------------------zipcode-----------------------------------------------
                     If (strdjtemplate.Contains("[title_zipcode]")) Then
                         If (ht("field_zipcodevisible") = False) Then
-                            strdjtemplate.Replace("[title_zipcode]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_zipcode]", "")
-                            strdjtemplate.Replace("[txt_zipcode]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_zipcode]", "")
                         Else
-                            strdjtemplate.Replace("[title_zipcode]", ht("field_lblzipcode"))
                             strdjtemplate = strdjtemplate.Replace("[title_zipcode]", ht("field_lblzipcode"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_zipcode]")) Then
-                        strdjtemplate.Replace("[txt_zipcode]", "<input type='text' name='txtzipcode' id='txtzipcode' />")
                         strdjtemplate = strdjtemplate.Replace("[txt_zipcode]", "<input type='text'name='txtzipcode' id='txtzipcode' />")
                     End If
 
                     '----------------------------------------------------------------------Address-------------------------------------
                     If (strdjtemplate.Contains("[title_address]")) Then
                         If (ht("field_addressvisible") = False) Then
-                            strdjtemplate.Replace("[title_address]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_address]", "")
-                            strdjtemplate.Replace("[txt_address]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_address]", "")
                         Else
-                            strdjtemplate.Replace("[title_address]", ht("field_lbladdress"))
                             strdjtemplate = strdjtemplate.Replace("[title_address]", ht("field_lbladdress"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_address]")) Then
-                        strdjtemplate.Replace("[txt_address]", "<textarea name='txtaddress' id='txtaddress'></textarea>")
                         strdjtemplate = strdjtemplate.Replace("[txt_address]", "<textarea name='txtaddress' id='txtaddress'></textarea>")
                     End If
 
                     '-----------------------------------------------------------Remarks---------------------------------------------------------------------
                     If (strdjtemplate.Contains("[title_remarks]")) Then
                         If (ht("field_remarksvisible") = False) Then
-                            strdjtemplate.Replace("[title_remarks]", "")
                             strdjtemplate = strdjtemplate.Replace("[title_remarks]", "")
-                            strdjtemplate.Replace("[txt_remarks]", "")
                             strdjtemplate = strdjtemplate.Replace("[txt_remarks]", "")
                         Else
-                            strdjtemplate.Replace("[title_remarks]", ht("field_lblremarks"))
                             strdjtemplate = strdjtemplate.Replace("[title_remarks]", ht("field_lblremarks"))
                         End If
                     End If
                     If (strdjtemplate.Contains("[txt_remarks]")) Then
-                        strdjtemplate.Replace("[txt_remarks]", "<textarea id='txtremarks' name='txtremarks' cols='4' rows='2'></textarea>")
                         strdjtemplate = strdjtemplate.Replace("[txt_remarks]", "<textarea id='txtremarks' name='txtremarks' cols='20' rows='2'></textarea>")
                     End If
 
                     If (ht("field_captchavisible") = False) Then
-                        strdjtemplate.Replace("[captcha]", "")
                         strdjtemplate = strdjtemplate.Replace("[captcha]", "")
                     End If
                     '---------------------------------------------------------------Captcha------------------------------------------------------------------
                     If (strdjtemplate.Contains("[captcha]")) Then
 
                         ScriptManager.RegisterStartupScript(Me.Page, Me.Page.GetType, "page-load", "DrawCaptcha();", True)
-                        strdjtemplate.Replace("[captcha]", "<input type='text' id='txtCaptcha' Style = 'background-image:url(" & ControlPath & "Images/1.jpg); text-align:center; border:none;'font-weight:bold; font-family:Modern'>")
                         strdjtemplate = strdjtemplate.Replace("[captcha]", "<input type='text' id='txtCaptcha' Style = 'background-image:url(" & ControlPath & "Images/1.jpg); text-align:center; border:none;color:blue;font-weight:bold; font-family:Modern' disabled><br><input type='text' id='txtInput'/>&nbsp<input type='image' src='" & ControlPath & "Images/" & refbuttonimage & "' id='btnrefresh' value='Refresh' onclick='DrawCaptcha();' /> ")
 
                     End If
 
                     '----------------------------------------------------------SubmitButton-----------------------------------------------------------------
                     If (strdjtemplate.Contains("[submit]")) Then
-                        strdjtemplate.Replace("[submit]", "<input type='image' onclick='return validateForm();' src='" & ControlPath & "Images/" & subbuttonimage & "' id='submit' name='btnsubmit'>")
                         strdjtemplate = strdjtemplate.Replace("[submit]", "<input type='image' onclick='return validateForm();' src='" & ControlPath & "Images/" & subbuttonimage & "' id='submit' name='btnsubmit'>")
                     End If
 
                     '-----------------------------------------------------------Cancel--------------------------------------------------
                     If (strdjtemplate.Contains("[cancel]")) Then
-                        strdjtemplate.Replace("[cancel]", "<input type='image' src='" & ControlPath & "Images/cancel.jpg' id='cancel' name='btncancel'>")
                         strdjtemplate = strdjtemplate.Replace("[cancel]", "<input type='image' src='" & ControlPath & "Images/" & cancelbuttonimage & "' id='cancel' name='btncancel'>")
                     End If
 
