@@ -163,12 +163,12 @@ Public Class SqlDataProvider
 
         ' Parameters are matched to the stored procedure by position, so their order must follow
         ' its parameter list. The caller owns the open reader and must close it.
-        Return CType(SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetContactForms"), ModuleId), IDataReader)
+        Return SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetContactForms"), ModuleId)
 
     End Function
     Public Overrides Function GetContactForm(ByVal ModuleId As Integer, ByVal ItemId As Integer) As IDataReader
 
-        Return CType(SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetContactForm"), ModuleId, ItemId), IDataReader)
+        Return SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetContactForm"), ModuleId, ItemId)
 
     End Function
     Public Overrides Sub AddContactForm(ByVal ModuleId As Integer, ByVal Name As String, ByVal Email As String, ByVal Phone As String, ByVal Address As String, ByVal Remarks As String, ByVal City As String, ByVal State As String, ByVal ZipCode As String, ByVal Country As String, ByVal CompanyName As String, ByVal CompanyWebsite As String)

@@ -36,7 +36,6 @@ Public Class ViewContactForm
             objState.Value = "-1"
             collcState.Add("all", objState)
             For i = 0 To objCountry.GetListEntryInfoCollection("country", "").Count - 1
-                objState = New Common.Lists.ListEntryInfo
                 objState = objCountry.GetListEntryInfoCollection("country", "").Item(i)
                 collcState.Add(i, objState)
             Next
@@ -63,9 +62,7 @@ Public Class ViewContactForm
             End If
 
             If (Not Page.IsPostBack) Then
-                Dim ControlsPath As String
-                ControlsPath = ControlPath
-                Dim strPath As String = Server.MapPath(ControlsPath) & "TemplateLayout.html"
+                Dim strPath As String = Server.MapPath(ControlPath) & "TemplateLayout.html"
 
                 Dim strTemplate As String = ""
                 Dim objstreamreader As StreamReader
@@ -347,9 +344,6 @@ Public Class ViewContactForm
             End If
 
 
-        Dim hs As Hashtable
-        hs = objModules.GetModuleSettings(ModuleId)
-
         Dim country As String = (Request.Form("CountryList"))
 
         Dim name As String = Request.Form("txtname")
@@ -375,10 +369,10 @@ Public Class ViewContactForm
         Dim remark As String = Request.Form("txtremarks")
 
 
-        Dim subject As String = hs("field_mailsubject")
+        Dim subject As String = ht("field_mailsubject")
 
 
-        Dim strbody As String = hs("field_mailbody")
+        Dim strbody As String = ht("field_mailbody")
 
         Dim obj As New ContactFormController
         Dim info As New ContactFormInfo
@@ -402,7 +396,7 @@ Public Class ViewContactForm
             obj.AddContactForm(info)
 
             If (email <> "") Then
-                If (hs("field_sendmail") = True) Then
+                If (ht("field_sendmail") = True) Then
 
                     SendEmail(email, subject, strbody)
 
