@@ -29,20 +29,20 @@ Public Class ViewContactForm
 
             'Map Script Call
 
-            Dim objCountry As New Common.Lists.ListController
-            Dim collcState As New Common.Lists.ListEntryInfoCollection
-            Dim objState As New Common.Lists.ListEntryInfo
-            objState.Text = "All"
-            objState.Value = "-1"
-            collcState.Add("all", objState)
-            For i = 0 To objCountry.GetListEntryInfoCollection("country", "").Count - 1
-                objState = objCountry.GetListEntryInfoCollection("country", "").Item(i)
-                collcState.Add(i, objState)
+            Dim objLists As New Common.Lists.ListController
+            Dim collcCountry As New Common.Lists.ListEntryInfoCollection
+            Dim objCountry As New Common.Lists.ListEntryInfo
+            objCountry.Text = "All"
+            objCountry.Value = "-1"
+            collcCountry.Add("all", objCountry)
+            For i = 0 To objLists.GetListEntryInfoCollection("country", "").Count - 1
+                objCountry = objLists.GetListEntryInfoCollection("country", "").Item(i)
+                collcCountry.Add(i, objCountry)
             Next
             Dim lstcountry As String = ""
             lstcountry = "<select id='CountryList' name='CountryList'>"
-            For K = 0 To collcState.Count - 1
-                lstcountry = lstcountry & "<option value=""" & collcState.Item(K).Text & """>" & collcState.Item(K).Text & "</option>"
+            For K = 0 To collcCountry.Count - 1
+                lstcountry = lstcountry & "<option value=""" & collcCountry.Item(K).Text & """>" & collcCountry.Item(K).Text & "</option>"
             Next
             lstcountry = lstcountry & "</select>"
 
