@@ -9,8 +9,7 @@ Public Class SettingsTests
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_lblname", "Full name", "field_namevisible", "True", "field_emailvisible", "False",
                     "field_smtpserver", "mail.example.org", "field_mapzoomlevel", "5 (city)", "field_mapuserinfo", "Shop", "field_mapaddress", "2 High St")
-        Dim template = Path.Combine(ModuleDir, "TemplateLayout.html")
-        File.WriteAllText(template, "<p>[txt_name]</p>")
+        File.WriteAllText(TemplateFile, "<p>[txt_name]</p>")
         Try
             Dim page = GetPage(PageUrl(moduleId, "Settings"))
             Assert.Contains("value=""Full name"" name=""ctl02$txtname""", page)
@@ -20,7 +19,7 @@ Public Class SettingsTests
             Assert.Contains("&lt;p&gt;[txt_name]&lt;/p&gt;</textarea>", page)
             Assert.Contains("initialize(5);showAddress('Shop','2 High St');", page)
         Finally
-            File.WriteAllText(template, "")
+            File.WriteAllText(TemplateFile, "")
         End Try
     End Sub
 
@@ -28,14 +27,13 @@ Public Class SettingsTests
     Public Sub LoadWithoutTheTemplateFileShowsTheErrorInTheModuleAndLoadsNoSetting()
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_lblname", "Full name")
-        Dim template = Path.Combine(ModuleDir, "TemplateLayout.html")
-        File.Move(template, template & ".away")
+        File.Move(TemplateFile, TemplateFile & ".away")
         Try
             Dim page = GetPage(PageUrl(moduleId, "Settings"))
             Assert.Contains("TemplateLayout.html", page.Substring(page.IndexOf("Error:")))
             Assert.Contains("value=""Name"" name=""ctl02$txtname""", page)
         Finally
-            File.Move(template & ".away", template)
+            File.Move(TemplateFile & ".away", TemplateFile)
         End Try
     End Sub
 
@@ -44,7 +42,6 @@ Public Class SettingsTests
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_namevisible", "True", "field_emailvisible", "True")
         Dim url = PageUrl(moduleId, "Settings")
-        Dim template = Path.Combine(ModuleDir, "TemplateLayout.html")
         Try
             Dim response = PostBack(url, GetPage(url), New Dictionary(Of String, String) From {
                 {"txtname", "Who are you"}, {"chkemail", Nothing}, {"Chkcapcha", "on"}, {"txtsmtp", "localhost"},
@@ -61,14 +58,14 @@ Public Class SettingsTests
             Assert.Equal("2525", settings("field_portnumber"))
             Assert.Equal("Country", settings("field_lblcountry"))
             Assert.Equal(35, settings.Count)
-            Assert.StartsWith("<div>[title_name]", File.ReadAllText(template))
+            Assert.StartsWith("<div>[title_name]", File.ReadAllText(TemplateFile))
 
             Dim view = GetPage(PageUrl(moduleId))
             Assert.Contains("<div>Who are you <input type='text' name='txtname' id='txtname' />  <input type='text' id='txtCaptcha'", view)
             Assert.DoesNotContain("txtemail", view)
             Assert.Contains("initialize(3);showAddress('','3 Low St');", view)
         Finally
-            File.WriteAllText(template, "")
+            File.WriteAllText(TemplateFile, "")
         End Try
     End Sub
 

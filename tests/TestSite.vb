@@ -9,6 +9,7 @@ Imports Xunit
 Public Module TestSite
     Public ReadOnly SiteDir As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".site"))
     Public ReadOnly ModuleDir As String = Path.Combine(SiteDir, "DesktopModules", "ContactForm")
+    Public ReadOnly TemplateFile As String = Path.Combine(ModuleDir, "TemplateLayout.html")
     Public ReadOnly SmtpLog As String = Path.Combine(SiteDir, "..", ".run", "smtp.log")
     Private ReadOnly _client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False})
     Private ReadOnly _random As New Random

@@ -31,8 +31,7 @@ Public Class ViewTests
         Dim moduleId = NewModuleId()
         SetSettings(moduleId, "field_namevisible", "True", "field_lblname", "Your name", "field_phonevisible", "False",
                     "field_captchavisible", "False")
-        Dim template = Path.Combine(ModuleDir, "TemplateLayout.html")
-        File.WriteAllText(template, "<p>[title_name]:[txt_name]</p><p>[title_phone][txt_phone]</p>[captcha][submit][cancel][map]")
+        File.WriteAllText(TemplateFile, "<p>[title_name]:[txt_name]</p><p>[title_phone][txt_phone]</p>[captcha][submit][cancel][map]")
         Try
             Dim page = GetPage(PageUrl(moduleId))
             Assert.Contains("<p>Your name:<input type='text' name='txtname' id='txtname' /></p><p></p>", page)
@@ -41,9 +40,9 @@ Public Class ViewTests
             Assert.Contains("id='submit' name='btnsubmit'", page)
             Assert.Contains("id='cancel' name='btncancel'", page)
             Assert.Contains("id='map_canvas'", page)
-            Assert.Equal(0, OpenHandles(template))
+            Assert.Equal(0, OpenHandles(TemplateFile))
         Finally
-            File.WriteAllText(template, "")
+            File.WriteAllText(TemplateFile, "")
         End Try
     End Sub
 
